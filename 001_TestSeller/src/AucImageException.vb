@@ -1,0 +1,9 @@
+Option Strict On
+
+''' <summary>
+''' CheckImageFile throws this for missing, wrong-type or oversized files. ImagePath rethrows it to
+''' the callers that show the error.
+''' </summary>
+Public Class AucImageException
+    Inherits System.ApplicationException
+End Class
