@@ -62,7 +62,7 @@ Partial Public Class frmMain
         ' While submitting, this button reads キャンセル. A click only records the cancel request and
         ' returns, leaving the running loop to end through the catches below.
         If Submitting = True Then
-            WebBrowser.Cancel = CancelCode.CancelFromForm
+            WebBrowser.Cancel = CancelCode.USER_CANCEL
             Return
         End If
         '出品設定データ読み込み
@@ -176,11 +176,11 @@ Partial Public Class frmMain
             Return
         Catch ex As AucCancelException
             Dim aucex As AucCancelException = CType(ex, AucCancelException)
-            If aucex.Cause = CancelCode.CancelFromForm Then
+            If aucex.Cause = CancelCode.USER_CANCEL Then
                 MsgBox("出品をキャンセルしました｡", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, "出品中止")
-            ElseIf aucex.Cause = CancelCode.CancelError Then
+            ElseIf aucex.Cause = CancelCode.DATA_ERROR Then
                 MsgBox(aucex.Msg, MsgBoxStyle.OKOnly + MsgBoxStyle.Exclamation)
-            ElseIf aucex.Cause = CancelCode.CancelUnknown Then
+            ElseIf aucex.Cause = CancelCode.BROWSER_ERROR Then
                 MsgBox("出品エラーです｡ブラウザで確認してください｡", MsgBoxStyle.Critical, "出品中止")
             End If
             Return
