@@ -805,7 +805,7 @@ Public Class AucBrowser
         End Try
 
         Dim wc As New Net.WebClient()
-
+        wc.DownloadFile(html.Substring(iend, iextend + 3 - iend), filename + ".jpg")
     End Sub
     Public Function GetItemStatus(ByVal url As String) As ItemStatusData
         NavigateUntilEvent(url, ToEvent.ShowingItem)

@@ -81,8 +81,8 @@ Friend Class ClosedItemsCollection
         End If
 
         If list.Count = 0 Then
-            ' list then is the same ArrayList as templist, so clearing one clears the other.
-            list = templist
+            ' list takes a copy, so the next Clear of templist leaves it whole.
+            list.AddRange(templist)
         End If
 
 
