@@ -92,6 +92,7 @@ Public Class frmCategoryView
 
         'Yahoo内部の該当URLを取得する
         Dim result As String = sr.ReadToEnd()
+        sr.Close()
 
         '正規表現でカテゴリ一覧の部分を取得
         Dim re As New Regex("<FONT ><A.+?</A")

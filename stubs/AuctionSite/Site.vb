@@ -18,7 +18,7 @@ Public Class Site
     Public Sub New(ByVal dataFile As String)
         Me.dataFile = dataFile
         State = SiteState.Load(dataFile)
-        Dim tree As String = Path.Combine(Path.GetDirectoryName(GetType(Site).Assembly.Location), "categories.txt")
+        Dim tree As String = Path.Combine(Path.GetDirectoryName(New Uri(GetType(Site).Assembly.CodeBase).LocalPath), "categories.txt")
         For Each line As String In File.ReadAllLines(tree)
             If Not line.StartsWith("#") AndAlso line.Trim() <> "" Then categories.Add(line.Split(ControlChars.Tab))
         Next
@@ -216,6 +216,10 @@ Public Class Site
             v(f.Name) = f.Value
         Next
         v("aID") = l.ID
+        v("Title") = l.Title
+        v("StartPrice") = l.StartPrice.ToString()
+        v("Description_plain_work") = l.Description
+        v("Quantity") = If(v("Quantity"), "1")
         Return v
     End Function
 
