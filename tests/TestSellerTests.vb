@@ -328,8 +328,12 @@ Public Class TestSellerTests
                    Dim f As frmMain = Open()
                    Dim compact As Integer = f.Height
                    f.btnShowBrowser.PerformClick()
+                   For i As Integer = 1 To 20
+                       Application.DoEvents()
+                       Threading.Thread.Sleep(20)
+                   Next
                    Assert.Equal("ブラウザを隠す", f.btnShowBrowser.Text)
-                   Assert.True(f.Height > compact)
+                   Assert.True(f.ClientSize.Height > f.WebBrowser.Top + 100)
                    f.btnShowBrowser.PerformClick()
                    Assert.Equal("ブラウザを表示", f.btnShowBrowser.Text)
                    Assert.Equal(compact, f.Height)

@@ -384,8 +384,9 @@ Partial Public Class frmMain
             LastFormSize = Me.Size
             HideBrowser()
         Else
-            ' A zero size removes the maximum limit HideBrowser set.
-            Me.MaximumSize = New Size(0, 0)
+            ' The largest window size lifts the maximum limit HideBrowser set; a zero size does not
+            ' lift it from the window manager under Mono.
+            Me.MaximumSize = SystemInformation.MaxWindowTrackSize
             Me.Size = LastFormSize
             btnShowBrowser.Text = "ブラウザを隠す"
             Me.SizeGripStyle = SizeGripStyle.Show
