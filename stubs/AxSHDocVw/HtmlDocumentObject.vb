@@ -199,8 +199,8 @@ Public Class ElementsCollection
     End Property
 
     ''' <summary>
-    ''' An element by its index in document order, or by its name: a group when several controls
-    ''' share the name, Nothing when none has it.
+    ''' An element by its index in document order, or by its name: a group of the same kind when
+    ''' several controls share the name, Nothing when none has it.
     ''' </summary>
     Default Public ReadOnly Property Item(ByVal key As Object) As Object
         Get
@@ -208,31 +208,9 @@ Public Class ElementsCollection
                 Dim named As List(Of HtmlNode) = nodes.Where(Function(n) n.GetAttributeValue("name", "") = CStr(key)).ToList()
                 If named.Count = 0 Then Return Nothing
                 If named.Count = 1 Then Return New HtmlElementObject(owner, named(0))
-                Return New ElementGroup(owner, named)
+                Return New ElementsCollection(owner, named)
             End If
             Return New HtmlElementObject(owner, nodes(CInt(key)))
-        End Get
-    End Property
-End Class
-
-Public Class ElementGroup
-    Private ReadOnly owner As HtmlDocumentObject
-    Private ReadOnly nodes As List(Of HtmlNode)
-
-    Friend Sub New(ByVal owner As HtmlDocumentObject, ByVal nodes As List(Of HtmlNode))
-        Me.owner = owner
-        Me.nodes = nodes
-    End Sub
-
-    Public ReadOnly Property length As Integer
-        Get
-            Return nodes.Count
-        End Get
-    End Property
-
-    Default Public ReadOnly Property Item(ByVal index As Integer) As HtmlElementObject
-        Get
-            Return New HtmlElementObject(owner, nodes(index))
         End Get
     End Property
 End Class
