@@ -84,12 +84,6 @@ Public Class FormsCollection
         nodes = owner.Doc.DocumentNode.Descendants("form").ToList()
     End Sub
 
-    Public ReadOnly Property length As Integer
-        Get
-            Return nodes.Count
-        End Get
-    End Property
-
     ''' <summary>A form by its index, or by its name.</summary>
     Default Public ReadOnly Property Item(ByVal key As Object) As FormObject
         Get

@@ -119,18 +119,6 @@ Public Class HtmlElementObject
         End Get
     End Property
 
-    Public ReadOnly Property id As String
-        Get
-            Return node.GetAttributeValue("id", "")
-        End Get
-    End Property
-
-    Public ReadOnly Property name As String
-        Get
-            Return node.GetAttributeValue("name", "")
-        End Get
-    End Property
-
     Private Sub SetFlag(ByVal attr As String, ByVal v As Boolean)
         If v Then
             node.SetAttributeValue(attr, attr)
