@@ -24,20 +24,29 @@ Public Module Ui
         Return t
     End Function
 
+    Private stuck As Boolean
+
+    ''' <summary>
+    ''' A piece of work still running after two minutes fails its test, and every later one at
+    ''' once, since the thread is still held; so no test waits forever.
+    ''' </summary>
     Public Sub Run(ByVal action As Action)
+        If stuck Then Throw New TimeoutException("An earlier test still holds the window thread.")
         Dim err As Exception = Nothing
-        Using done As New ManualResetEvent(False)
-            work.Add(Sub()
-                         Try
-                             action()
-                         Catch ex As Exception
-                             err = ex
-                         Finally
-                             done.Set()
-                         End Try
-                     End Sub)
-            done.WaitOne()
-        End Using
+        Dim done As New ManualResetEvent(False)
+        work.Add(Sub()
+                     Try
+                         action()
+                     Catch ex As Exception
+                         err = ex
+                     Finally
+                         done.Set()
+                     End Try
+                 End Sub)
+        If Not done.WaitOne(TimeSpan.FromMinutes(2)) Then
+            stuck = True
+            Throw New TimeoutException("The test's window work did not end within two minutes.")
+        End If
         If err IsNot Nothing Then ExceptionDispatchInfo.Capture(err).Throw()
     End Sub
 
@@ -61,31 +70,50 @@ Public Module Ui
     End Function
 End Module
 
-''' <summary>Answers the message boxes shown while it lives, keeping their texts.</summary>
+''' <summary>
+''' Answers the message boxes shown while it lives, keeping their texts. Mono runs a Windows
+''' Forms timer's Tick only inside DoEvents or a message loop whose form has loaded, and never again
+''' once a Tick has thrown, so a thread-pool timer posts the look to the window thread instead:
+''' every message loop there runs posted calls, a message box's own loop included.
+''' </summary>
 Public Class Dialogs
     Implements IDisposable
 
     Public ReadOnly Texts As New List(Of String)
     Public Answer As DialogResult = DialogResult.Yes
-    Private WithEvents timer As New Windows.Forms.Timer With {.Interval = 50}
+    Private ReadOnly poster As New Control
+    Private ReadOnly watch As Threading.Timer
+    Private stopped As Boolean
 
     Public Sub New(Optional ByVal answer As DialogResult = DialogResult.Yes)
         Me.Answer = answer
-        timer.Start()
+        poster.CreateControl()
+        watch = New Threading.Timer(AddressOf Post, Nothing, 50, 50)
     End Sub
 
-    Private Sub timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
+    Private Sub Post(ByVal state As Object)
+        SyncLock poster
+            If Not stopped Then poster.BeginInvoke(New MethodInvoker(AddressOf AnswerBoxes))
+        End SyncLock
+    End Sub
+
+    ''' <summary>Keeps each box's text once and answers it until its loop has closed it.</summary>
+    Private Sub AnswerBoxes()
+        If stopped Then Return
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                Texts.Add(CStr(GetPrivate(f, "msgbox_text")))
+                If f.DialogResult = DialogResult.None Then Texts.Add(CStr(GetPrivate(f, "msgbox_text")))
                 f.DialogResult = Answer
             End If
         Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        timer.Stop()
-        timer.Dispose()
+        SyncLock poster
+            stopped = True
+        End SyncLock
+        watch.Dispose()
+        poster.Dispose()
     End Sub
 End Class
 

@@ -84,6 +84,8 @@ Public Class AxWebBrowser
         Try
             Dim req As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
             req.CookieContainer = cookies
+            ' The site closes every connection after its answer, so none is kept for the next request.
+            req.KeepAlive = False
             req.AllowAutoRedirect = True
             req.Method = method
             If body IsNot Nothing Then
