@@ -13,7 +13,7 @@ export MONO_IOMAP=all FONTCONFIG_FILE="$here/fonts.conf"
 port=${SITE_PORT:-18080}
 data=${2:-$here/site-data.xml}
 pids=()
-trap 'for p in "${pids[@]:-}"; do [ -n "$p" ] && kill "$p" 2>/dev/null || true; done' EXIT
+trap 'for p in "${pids[@]:-}"; do [ -n "$p" ] && kill "$p" 2>/dev/null || true; done; wait' EXIT
 
 display() {
   if [ -z "${DISPLAY:-}" ]; then

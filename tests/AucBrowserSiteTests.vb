@@ -94,6 +94,12 @@ Public Class AucBrowserSiteTests
                        Assert.Equal(ended.Title, Newest().Title)
                        Assert.Equal(ended.Description, Newest().Description)
                        Assert.False(Newest().Ended())
+                       Dim twoDays As Listing = site.State.Find("x22000006")
+                       twoDays.Fields.Single(Function(x) x.Name = "Duration").Value = "2"
+                       twoDays.Fields.Add(New Field With {.Name = "ClosingTime", .Value = "7"})
+                       twoDays.Fields.Add(New Field With {.Name = "shipname2", .Value = "旧便"})
+                       h.Browser.ResubmitAuction(New ItemData With {.SubmitUrl = TestSite.ItemUrl & twoDays.ID, .ClosingDate = Date.Today.AddDays(4), .ClosingHour = -1})
+                       Assert.Equal({"7", ""}, {Newest().FieldValue("ClosingTime"), Newest().FieldValue("shipname2")})
 
                        Dim target As Listing = Newest()
                        h.Browser.UpdateAuction(New ItemData With {.SubmitUrl = TestSite.ItemUrl & target.ID, .Description = "変更後の説明", .Cash = True,
@@ -177,7 +183,7 @@ Public Class AucBrowserSiteTests
                        Dim l As Listing = site.State.Find("x21000002")
                        Assert.Equal({l.Access, 3}, {s.Access, s.Watch})
                        Assert.Equal(ItemStatus.Selling_NoBid, s.Status)
-                       Assert.Equal(New Date(2008, l.EndTime.Month, l.EndTime.Day, l.EndTime.Hour, l.EndTime.Minute, 0), s.ClosedTime)
+                       Assert.Equal(New Date(l.EndTime.Year, l.EndTime.Month, l.EndTime.Day, l.EndTime.Hour, l.EndTime.Minute, 0), s.ClosedTime)
                        Assert.Equal(l.Access + 1, h.Browser.GetItemStatus(TestSite.ItemUrl & "x21000002").Access)
                        Assert.Equal(ItemStatus.Selling_Bid, h.Browser.GetItemStatus(TestSite.ItemUrl & "x21000012").Status)
                        Assert.Equal(ItemStatus.Closed_NoBid, h.Browser.GetItemStatus(TestSite.ItemUrl & "x22000001").Status)

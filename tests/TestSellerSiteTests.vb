@@ -29,6 +29,18 @@ Public Class TestSellerSiteTests
                        Dim music As TreeNode = v.TreeView1.Nodes(2)
                        music.Expand()
                        Assert.Equal({"CD", "楽器"}, music.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+                       Dim books As TreeNode = v.TreeView1.Nodes(3)
+                       Dim booksUrl As String = CStr(books.Tag)
+                       books.Tag = "http://list4.auctions.yahoo.co.jp/jp/missing-submit.html"
+                       Using d As New Dialogs
+                           books.Expand()
+                           Assert.Single(d.Texts)
+                       End Using
+                       Assert.False(books.IsExpanded)
+                       books.Tag = booksUrl
+                       books.Expand()
+                       Assert.True(books.IsExpanded)
+                       Assert.NotEqual("×", books.Nodes(0).Tag)
                        Dim pc As TreeNode = v.TreeView1.Nodes(0)
                        pc.Expand()
                        pc.Nodes(0).Expand()
@@ -100,15 +112,24 @@ Public Class TestSellerSiteTests
                    CallPrivate(f, "SaveItemData", s.StandingByFolder, False, False, Nothing)
                    f.MenuItem2.PerformClick()
                    f.ctbTitle.Text = "一括B"
+                   f.dcbDescription.Text = "説明B"
                    f.lblCategory.Text = "パソコン"
                    CType(GetPrivate(f, "TreeCategory"), frmCategoryView).CateUrl = TestSite.Leaf
                    f.txtStartPrice.Text = "700"
                    CallPrivate(f, "SaveItemData", s.StandingByFolder, False, False, Nothing)
                    SetPrivate(f, "ItemFiles", Directory.GetFiles(s.StandingByFolder).OrderBy(Function(p) p).ToArray())
                    f.chkPreview.Checked = False
+                   Dim cancelled As Boolean
+                   AddHandler f.WebBrowser.WaitingEvent, Sub(m)
+                                                             If m = "Loop In" AndAlso f.ctbTitle.Text = "一括B" AndAlso Not cancelled Then
+                                                                 cancelled = True
+                                                                 f.btnStart.PerformClick()
+                                                             End If
+                                                         End Sub
                    Using d As New Dialogs
                        f.btnStart.PerformClick()
-                       Assert.Equal({"出品完了"}, d.Texts)
+                       f.btnStart.PerformClick()
+                       Assert.Equal({"出品をキャンセルしました｡", "出品完了"}, d.Texts)
                    End Using
                    Assert.Empty(Directory.GetFiles(s.StandingByFolder))
                    Dim moved As String() = Directory.GetFiles(s.SubmittedFolder).OrderBy(Function(p) p).ToArray()

@@ -153,6 +153,8 @@ Public Class TestSellerTests
                    DoubleClick(clb, 0)
                    Assert.Equal({"b"}, clb.CheckedKeys)
                    Assert.Equal("c", clb.Items(1).Item.Key)
+                   Assert.Equal(3, clb.AllItems.Length)
+                   Assert.Empty(clb.CheckedKeys)
                    clb.CheckedKeys = {"a"}
                    Assert.Equal({"a"}, clb.CheckedKeys)
                    Using d As New Dialogs
@@ -208,6 +210,12 @@ Public Class TestSellerTests
                    boxes(1).ImagePath = jpg
                    boxes(1).Comment = "正面"
                    Assert.Equal(jpg, LabelPictureBox.GetValidImageSets().Single().Path)
+                   Dim damaged As String = Path.GetTempFileName() & ".jpg"
+                   File.WriteAllText(damaged, "no picture")
+                   Using d As New Dialogs
+                       CallPrivate(boxes(2), "OnDragDrop", Drop(New DataObject(DataFormats.FileDrop, {damaged})))
+                       Assert.Equal({"画像ファイルを選択できません" & vbCrLf & "種類やサイズを確認してください｡"}, d.Texts)
+                   End Using
                    CallPrivate(boxes(0), "OnDragDrop", Drop(New DataObject(boxes(1))))
                    Assert.Equal({jpg, "正面"}, {boxes(0).ImagePath, boxes(0).Comment})
                    Assert.Null(boxes(1).ImagePath)
@@ -246,6 +254,9 @@ Public Class TestSellerTests
                        CallPrivate(s, "btnOK_Click", s, EventArgs.Empty)
                        s.chkBank.Checked = True
                        s.licBankName.Items = {"みずほ銀行"}
+                       Dim fromOtherList As DragEventArgs = Drop(New DataObject(0))
+                       CallPrivate(s.licPayment.udlItems, "OnDragEnter", fromOtherList)
+                       Assert.Equal(DragDropEffects.None, fromOtherList.Effect)
                        Dim standby As String = s.txtStandingBy.Text
                        s.txtStandingBy.Text = s.txtSubmitted.Text
                        CallPrivate(s, "btnOK_Click", s, EventArgs.Empty)

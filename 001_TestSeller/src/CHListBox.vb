@@ -75,9 +75,11 @@ Public Class ChListBox
         ' check column is always filled with the window colour, so the selection highlight never
         ' covers it.
         Dim sRectangle As New Rectangle(e.Bounds.X + 15, e.Bounds.Y, e.Bounds.Width - 16, e.Bounds.Height)
-        e.Graphics.FillRectangle(New SolidBrush(e.BackColor), CType(sRectangle, Rectangle))
+        Using backBrush As New SolidBrush(e.BackColor)
+            e.Graphics.FillRectangle(backBrush, CType(sRectangle, Rectangle))
+        End Using
         sRectangle = New Rectangle(e.Bounds.X, e.Bounds.Y, 13, e.Bounds.Height)
-        e.Graphics.FillRectangle(New SolidBrush(SystemColors.Window), CType(sRectangle, Rectangle))
+        e.Graphics.FillRectangle(SystemBrushes.Window, CType(sRectangle, Rectangle))
 
         ' Index -1 is drawn when the list is empty. In that case only the background is painted.
         If e.Index > -1 And e.Index < Me.Items.Count Then
@@ -166,6 +168,7 @@ Public Class ChListBox
                 If CurCheckItem.Checked = bCheck Then CheckCount = CheckCount - 1
                 Me.Items.RemoveAt(CurIdx)
                 Me.HorizontalExtent = 0
+                If Me.Items.Count = 0 Then Me.lblInit.Visible = True
             End If
         End If
     End Sub
@@ -216,14 +219,15 @@ Public Class ChListBox
     End Sub
 
     ''' <summary>
-    ''' Reading this property clears Checked on every item in the list. The array holds those same
-    ''' objects.
+    ''' Reading this property clears Checked on every item in the list, so the checked block is
+    ''' emptied too. The array holds those same objects.
     ''' </summary>
     Public Property AllItems() As CheckedBoxItem()
         Get
             For Each SubitmA As Object In Me.Items
                 CType(SubitmA, CheckedBoxItem).Checked = False
             Next SubitmA
+            Me.CheckCount = 0
             Dim BabyItem((Me.Items.Count) - 1) As CheckedBoxItem
             Me.Items.CopyTo(CType(BabyItem, Object()), 0)
             Return BabyItem

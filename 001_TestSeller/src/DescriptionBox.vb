@@ -50,7 +50,7 @@ Public Class DescriptionBox : Inherits TextBox
         Dim Ext As String
         ' Only the first dropped file is read; any others are ignored.
         Dim FileName As String = data(0)
-        Ext = System.IO.Path.GetExtension(FileName)
+        Ext = System.IO.Path.GetExtension(FileName).ToLower()
         If Ext = ".txt" Or Ext = ".htm" Or Ext = ".html" Then
             Dim sr As New System.IO.StreamReader(FileName, _
             System.Text.Encoding.Default)

@@ -11,6 +11,10 @@ Public Class DurationComboBox : Inherits ComboBox
         AddHandler Timer1.Tick, AddressOf CheckHour
         Timer1.Start()
     End Sub
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then Timer1.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
     ''' <summary>
     ''' Hours from the current whole hour to the earliest closing: 10:00 gives 23:00 the next day,
     ''' 14:00 gives 02:00 two days later.
@@ -65,9 +69,13 @@ Public Class DurationComboBox : Inherits ComboBox
             array.Add(New ClosingDate(edt))
             edt = edt.AddDays(1)
         Next
+        ' The list is rebuilt on every drop-down, so the chosen day is selected again; a day no
+        ' longer offered leaves nothing selected.
+        Dim chosen As Object = Me.SelectedValue
         Me.DataSource = array
         Me.DisplayMember = "Display"
         Me.ValueMember = "Value"
+        If Not chosen Is Nothing Then Me.SelectedIndex = array.Cast(Of ClosingDate)().ToList().FindIndex(Function(c) c.Value.Date = CDate(chosen).Date)
 
         MyBase.OnDropDown(e)
     End Sub

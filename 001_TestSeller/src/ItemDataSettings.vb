@@ -26,9 +26,11 @@ Friend Class ItemDataSettings
         Dim fstream As New FileStream(fn, FileMode.Create)
 
         formatter = New BinaryFormatter
-        formatter.Serialize(fstream, id)
-
-        fstream.Close()
+        Try
+            formatter.Serialize(fstream, id)
+        Finally
+            fstream.Close()
+        End Try
 
     End Sub
 

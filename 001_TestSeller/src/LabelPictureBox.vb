@@ -106,19 +106,26 @@ Public Class LabelPictureBox
 
             Dim imagefile As IO.FileStream
             Try
-                ' A missing file, an extension other than jpeg, jpg or gif, or a size over 1048576
-                ' bytes (1 MiB) throws AucImageException. The previous image and path then stay as
-                ' they were.
+                ' A missing file, an extension other than jpeg, jpg or gif, a size over 1048576
+                ' bytes (1 MiB) or content that is no image throws AucImageException. The previous
+                ' image and path then stay as they were.
                 CheckImageFile(Value)
 
                 imagefile = New IO.FileStream(Value, IO.FileMode.Open, IO.FileAccess.Read)
-                [Image] = Image.FromStream(imagefile)
+                ' The image is read from a copy in memory, which it keeps for as long as it is
+                ' drawn or saved; the file stream itself is closed below.
+                Dim imagecopy As New IO.MemoryStream
+                imagefile.CopyTo(imagecopy)
+                [Image] = Image.FromStream(imagecopy)
                 pImagePath = Value
                 ' Loading an image clears the comment, so any comment must be set after ImagePath.
                 Me.Comment = ""
 
             Catch e As ApplicationException
                 Throw e
+            Catch e As ArgumentException
+                ' Content that is not a readable image is refused like a wrong file type.
+                Throw New AucImageException()
             Finally
                 ' The stream is closed whether loading succeeded or threw.
                 If Not imagefile Is Nothing Then

@@ -93,6 +93,7 @@ Public Class frmCategoryView
         'Yahoo内部の該当URLを取得する
         Dim result As String = sr.ReadToEnd()
         sr.Close()
+        wc.Dispose()
 
         '正規表現でカテゴリ一覧の部分を取得
         Dim re As New Regex("<FONT ><A.+?</A")
@@ -143,10 +144,20 @@ Public Class frmCategoryView
         ' AfterCollapse pair up the same way.
         TreeView1.BeginUpdate()
         ' Only the placeholder triggers a download, so each branch is fetched once. After that its
-        ' real children stay.
+        ' real children stay. A failed download puts the placeholder back and cancels the expand,
+        ' so AfterExpand does not run and EndUpdate is called here; the next expand tries again.
         If e.Node.Nodes(0).Tag = "×" Then
+            Dim placeholder As TreeNode = e.Node.Nodes(0)
             e.Node.Nodes.Clear()
-            SetCategoryList(e.Node, CType(e.Node.Tag, String))
+            Try
+                SetCategoryList(e.Node, CType(e.Node.Tag, String))
+            Catch ex As Exception
+                e.Node.Nodes.Clear()
+                e.Node.Nodes.Add(placeholder)
+                e.Cancel = True
+                TreeView1.EndUpdate()
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            End Try
         End If
     End Sub
 

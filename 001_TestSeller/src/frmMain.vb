@@ -195,6 +195,9 @@ Partial Public Class frmMain
             MsgBox(ex.Message, MsgBoxStyle.Critical, "出品中止")
             Return
         Finally
+            ' A batch stopped partway keeps only the files it has not submitted, the first of which
+            ' is loaded; the ones before it were deleted from the standby folder.
+            If i > 0 And i < SubmitCount Then ItemFiles = ItemFiles.Skip(i).ToArray()
             Submitting = False
             btnStart.Text = "出品"
             btnStart.ForeColor = SystemColors.ControlText

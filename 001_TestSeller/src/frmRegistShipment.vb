@@ -29,10 +29,10 @@ Public Class frmRegistShipment
             sp.ShippingFee = Me.txtShippingFee.Text
         Else
             sp = New AucBrowser.Shipment(Me.cmbShipmentName.Text, Me.txtShippingFee.Text)
-            ' The key has one-second resolution. lastkey is Shared, so a second shipment created
-            ' in the same second, even from another dialog, gets "A" appended.
+            ' The key has one-second resolution. lastkey is Shared, so each further shipment created
+            ' in the same second, even from another dialog, gets one more "A" than the last key.
             sp.Key = Date.Now.ToString("yyMMddHHmmss")
-            If sp.Key = lastkey Then sp.Key &= "A"
+            If Not lastkey Is Nothing AndAlso lastkey.StartsWith(sp.Key) Then sp.Key = lastkey & "A"
             lastkey = sp.Key
         End If
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

@@ -120,12 +120,15 @@ Public Class UpdownListBox
         'ドラッグを開始する
         Dim itemIndex As Integer = index
         ' The payload is the source index as an Integer; OnDragEnter refuses any drag that carries
-        ' no Int32.
+        ' no Int32, or that another list started, since the index holds only in this list.
+        Dragging = True
         Me.DoDragDrop(itemIndex, Windows.Forms.DragDropEffects.Copy)
+        Dragging = False
     End Sub
+    Private Dragging As Boolean
 
     Protected Overrides Sub OnDragEnter(ByVal drgevent As System.Windows.Forms.DragEventArgs)
-        If drgevent.Data.GetDataPresent(GetType(System.Int32)) = True Then
+        If Dragging AndAlso drgevent.Data.GetDataPresent(GetType(System.Int32)) = True Then
             drgevent.Effect = System.Windows.Forms.DragDropEffects.Copy
         Else
             drgevent.Effect = System.Windows.Forms.DragDropEffects.None
@@ -133,7 +136,7 @@ Public Class UpdownListBox
     End Sub
 
     Protected Overrides Sub OnDragDrop(ByVal drgevent As System.Windows.Forms.DragEventArgs)
-        If drgevent.Data.GetDataPresent(GetType(Integer)) = True Then
+        If Dragging AndAlso drgevent.Data.GetDataPresent(GetType(Integer)) = True Then
             Dim mousePt As New Point(drgevent.X, drgevent.Y)
             Dim clientPt As Point = Me.PointToClient(mousePt)
             Dim dropIndex As Integer = Me.IndexFromPoint(clientPt)

@@ -138,8 +138,8 @@ Public Class AucBrowser
             Dim i As Integer
             For i = 0 To rucu.Count - 1
                 ' Title, price and time matches are paired by position i, so each row must yield
-                ' exactly one of each, in the same order. The year is always 2008.
-                Dim d As New Date(2008, CInt(rtim(i).Groups(1).Value), CInt(rtim(i).Groups(2).Value), CInt(rtim(i).Groups(3).Value), CInt(rtim(i).Groups(4).Value), 0)
+                ' exactly one of each, in the same order. SiteTime gives the year.
+                Dim d As Date = SiteTime(rtim(i))
                 c = d
                 ' A False from Add ends the whole scan, not only this page.
                 If Not ClosedItems.Add(rucu(i).Groups("title").Value, rpri(i).Groups("price").Value, rucu(i).Groups("url").Value, c) Then
@@ -322,7 +322,7 @@ Public Class AucBrowser
             NavigateUntilEvent("http://closeduser.auctions.yahoo.co.jp/jp/show/mystatus?select=closed&hasWinner=0&apg=" + currentpage.ToString, ToEvent.ClosedList)
 
             Dim matche As Match = Regex.Match(InnerString, "(\d{1,2})月 (\d{1,2})日 (\d{1,2})時 (\d{1,2})分")
-            Dim d2 As New Date(2008, CInt(matche.Groups(1).Value), CInt(matche.Groups(2).Value), CInt(matche.Groups(3).Value), CInt(matche.Groups(4).Value), 0)
+            Dim d2 As Date = SiteTime(matche)
             If s > d2 Then
                 length = currentpage
             ElseIf s = d2 Then
@@ -346,7 +346,7 @@ Public Class AucBrowser
             If Not mdescent.Success Then
                 Return False
             End If
-            Dim tdescent As New Date(2008, CInt(mdescent.Groups(1).Value), CInt(mdescent.Groups(2).Value), CInt(mdescent.Groups(3).Value), CInt(mdescent.Groups(4).Value), 0)
+            Dim tdescent As Date = SiteTime(mdescent)
             If tdescent < s Then
                 Return False 'タイミングが合わない
             End If
@@ -386,7 +386,7 @@ Public Class AucBrowser
             If Not mdescent.Success Then
                 Return False
             End If
-            Dim tdescent As New Date(2008, CInt(mdescent.Groups(1).Value), CInt(mdescent.Groups(2).Value), CInt(mdescent.Groups(3).Value), CInt(mdescent.Groups(4).Value), 0)
+            Dim tdescent As Date = SiteTime(mdescent)
             If tdescent < endtime Then
                 Return False 'タイミングが合わない
             End If
@@ -427,13 +427,15 @@ Public Class AucBrowser
             End If
             SetPayments(id)
             SetShipments(id)
-            If .elements("Duration").value = 2 Then
-                ' Only when Duration already reads 2, the hour is shifted by (current hour − 12)
-                ' and wrapped below zero by adding 24. Example: closing hour 20 at 15:00 becomes
-                ' 17, and at 9:00 it becomes 23.
+            If .elements("Duration").value = 2 AndAlso id.ClosingHour > -1 Then
+                ' Only when Duration already reads 2 and an hour is chosen, the hour is shifted by
+                ' (current hour − 12) and wrapped into 0 to 23. Example: closing hour 20 at 15:00
+                ' becomes 17, at 9:00 it becomes 23, and 22 at 5:00 becomes 5.
                 id.ClosingHour -= (Date.Now.Hour - 12)
                 If id.ClosingHour < 0 Then
                     id.ClosingHour += 24
+                ElseIf id.ClosingHour > 23 Then
+                    id.ClosingHour -= 24
                 End If
             End If
             .elements("Duration").value = c.Duration
@@ -521,7 +523,7 @@ Public Class AucBrowser
         Dim hwndh As IntPtr = Handle
         SetForegroundWindow(hwndh.ToInt32)
         hwndh = Browser.Handle
-        ImmAssociateContext(hwndh.ToInt32, 0)
+        ImmAssociateContext(hwndh, IntPtr.Zero)
 
         Browser.Document.forms(0).elements("ImageFile1").focus()
         ' SendKeys treats + ^ % ~ ( ) { } [ ] as commands, so each is wrapped in braces. For
@@ -533,7 +535,7 @@ Public Class AucBrowser
             Browser.Document.forms(0).elements("ImageFile2").disabled = False
             Browser.Document.forms(0).elements("ImageFile2").focus()
             SendKeys.SendWait(Regex.Replace(id.Images(1).Path, "[+^%~(){}\[\]]", "{$0}"))
-            If id.Images.Length = 3 Then
+            If id.Images.Length >= 3 Then
                 Browser.Document.forms(0).elements("ImageFile3").disabled = False
                 Browser.Document.forms(0).elements("ImageFile3").focus()
                 SendKeys.SendWait(Regex.Replace(id.Images(2).Path, "[+^%~(){}\[\]]", "{$0}"))
@@ -735,7 +737,7 @@ Public Class AucBrowser
             Else
                 Dim i As Integer
                 For i = 0 To 9
-                    .elements("shipname" + inputstep.ToString).value = ""
+                    .elements("shipname" + (i + 1).ToString).value = ""
                 Next
 
             End If
@@ -846,9 +848,9 @@ Public Class AucBrowser
         End If
         Dim i As Integer = InnerString.IndexOf("終了日時：")
         Dim R As New Regex("(\d{1,2})月 (\d{1,2})日 (\d{1,2})時 (\d{1,2})分")
-        ' Closing time is the first date after the "終了日時：" label, with the year fixed at 2008.
+        ' Closing time is the first date after the "終了日時：" label, with the year from SiteTime.
         Dim mDescent As Match = R.Match(InnerString, i)
-        id.ClosedTime = New Date(2008, CInt(mDescent.Groups(1).Value), CInt(mDescent.Groups(2).Value), CInt(mDescent.Groups(3).Value), CInt(mDescent.Groups(4).Value), 0)
+        id.ClosedTime = SiteTime(mDescent)
         Return id
 
 
@@ -859,6 +861,19 @@ Public Class AucBrowser
             Return Browser.LocationURL
         End Get
     End Property
+
+    ''' <summary>
+    ''' The site shows month, day, hour and minute only. The year is the one that puts the time at
+    ''' most a month ahead and less than eleven months back, since listings end within days and
+    ''' ended ones are listed for months. The date is read in the leap year 2008, so 2/29 parses.
+    ''' </summary>
+    Private Shared Function SiteTime(ByVal m As Match) As Date
+        Dim d As New Date(2008, CInt(m.Groups(1).Value), CInt(m.Groups(2).Value), CInt(m.Groups(3).Value), CInt(m.Groups(4).Value), 0)
+        Dim years As Integer = Now.Year - 2008
+        If d.AddYears(years) > Now.AddMonths(1) Then years -= 1
+        If d.AddYears(years) <= Now.AddMonths(-11) Then years += 1
+        Return d.AddYears(years)
+    End Function
 
     Private Function GetIDfromUrl(ByVal url As String) As String
         ' The ID is whatever follows the last '/'; for example, "a/b/c123" gives "c123".
@@ -871,6 +886,6 @@ Public Class AucBrowser
     End Sub
 
     Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Integer) As Integer
-    Public Declare Function ImmAssociateContext Lib "Imm32.dll" (ByVal hWnd As Long, ByVal hIMC As Long) As Long
+    Public Declare Function ImmAssociateContext Lib "Imm32.dll" (ByVal hWnd As IntPtr, ByVal hIMC As IntPtr) As IntPtr
 
 End Class

@@ -3,4 +3,4 @@
 int GetSystemMenu(int hWnd, int bRevert) { return 0; }
 int RemoveMenu(int hMenu, int nPosition, int uFlags) { return 1; }
 int SetForegroundWindow(int hWnd) { return 1; }
-long long ImmAssociateContext(long long hWnd, long long hIMC) { return 0; }
+void *ImmAssociateContext(void *hWnd, void *hIMC) { return 0; }
