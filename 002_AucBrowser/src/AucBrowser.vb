@@ -119,7 +119,6 @@ Public Class AucBrowser
 
     'すべてのクローズドアイテムリストの状態を返す
     Public Function GetClosedItems(ByVal addmode As Boolean) As SubmittedItemData()
-        Dim c As Date
         ClosedItems.Clear(addmode)
 
         NavigateUntilEvent("http://closeduser.auctions.yahoo.co.jp/jp/show/mystatus?select=closed&hasWinner=0&apg=1", ToEvent.ClosedList)
@@ -127,28 +126,26 @@ Public Class AucBrowser
 
         Dim apg As Integer = 1
         Do While 1
-            Dim rucu As MatchCollection = Regex.Matches(InnerString, "(?<url>page.+?/auction.+?)"">(?<title>.+?)</A")
+            Dim rurl As MatchCollection = Regex.Matches(InnerString, "(?<url>page.+?/auction.+?)"">(?<title>.+?)</A")
 
-            If rucu.Count = 0 Then
+            If rurl.Count = 0 Then
                 Exit Do
             End If
 
             Dim rpri As MatchCollection = Regex.Matches(InnerString, "(?<price>\d{0,3},*\d{1,3}) 円")
             Dim rtim As MatchCollection = Regex.Matches(InnerString, "(\d{1,2})月 (\d{1,2})日 (\d{1,2})時 (\d{1,2})分")
             Dim i As Integer
-            For i = 0 To rucu.Count - 1
+            For i = 0 To rurl.Count - 1
                 ' Title, price and time matches are paired by position i, so each row must yield
                 ' exactly one of each, in the same order. SiteTime gives the year.
-                Dim d As Date = SiteTime(rtim(i))
-                c = d
                 ' A False from Add ends the whole scan, not only this page.
-                If Not ClosedItems.Add(rucu(i).Groups("title").Value, rpri(i).Groups("price").Value, rucu(i).Groups("url").Value, c) Then
+                If Not ClosedItems.Add(rurl(i).Groups("title").Value, rpri(i).Groups("price").Value, rurl(i).Groups("url").Value, SiteTime(rtim(i))) Then
                     Exit Do
                 End If
             Next
 
             ' A page with fewer than 50 rows is the last one.
-            If rucu.Count < 50 Then
+            If rurl.Count < 50 Then
                 Exit Do
             End If
             apg += 1
@@ -162,8 +159,8 @@ Public Class AucBrowser
         Dim apg As Integer = 1
         NavigateUntilEvent("http://openuser.auctions.yahoo.co.jp/jp/show/mystatus?alocale=0jp&select=selling&apg=" + apg.ToString, ToEvent.SellingList)
         Do While 1
-            Dim rucu As MatchCollection = Regex.Matches(InnerString, "(?<url>page.+?auction/\w*\d{7,8})"">(?<title>.+?)<")
-            If rucu.Count = 0 Then
+            Dim rurl As MatchCollection = Regex.Matches(InnerString, "(?<url>page.+?auction/\w*\d{7,8})"">(?<title>.+?)<")
+            If rurl.Count = 0 Then
                 Exit Do
             End If
             ' Each row gives five cells, and the first row starts at cell 6. Within a row, +0 is
@@ -175,7 +172,7 @@ Public Class AucBrowser
             Dim indp As Integer
             Dim index As Integer
             Dim t As String
-            For Each m As Match In rucu
+            For Each m As Match In rurl
                 Dim c As New SubmittedItemData
                 c.Title = m.Groups("title").Value.Replace("&amp;", "&")
                 c.Url = "http://" + m.Groups("url").Value
@@ -321,8 +318,8 @@ Public Class AucBrowser
 
             NavigateUntilEvent("http://closeduser.auctions.yahoo.co.jp/jp/show/mystatus?select=closed&hasWinner=0&apg=" + currentpage.ToString, ToEvent.ClosedList)
 
-            Dim matche As Match = Regex.Match(InnerString, "(\d{1,2})月 (\d{1,2})日 (\d{1,2})時 (\d{1,2})分")
-            Dim d2 As Date = SiteTime(matche)
+            Dim m As Match = Regex.Match(InnerString, "(\d{1,2})月 (\d{1,2})日 (\d{1,2})時 (\d{1,2})分")
+            Dim d2 As Date = SiteTime(m)
             If s > d2 Then
                 length = currentpage
             ElseIf s = d2 Then
@@ -505,25 +502,23 @@ Public Class AucBrowser
             PushAuctionButton(93, ToEvent.LoadingPicture)
         Else
             Dim i As Integer = 77
-            Dim v2 As Object
+            Dim label As Object
             Do
                 i -= 1
                 Try
-                    v2 = Browser.Document.forms("auction").elements(i).value
+                    label = Browser.Document.forms("auction").elements(i).value
                 Catch
-                    v2 = Nothing
+                    label = Nothing
                 End Try
 
-            Loop While v2 <> "画像登録画面へ"
+            Loop While label <> "画像登録画面へ"
             PushAuctionButton(i, ToEvent.LoadingPicture)
         End If
 
         ' The control is brought to the front and the browser's IME context is detached (context
         ' 0). SendKeys then types the path as plain characters into whichever field has focus.
-        Dim hwndh As IntPtr = Handle
-        SetForegroundWindow(hwndh.ToInt32)
-        hwndh = Browser.Handle
-        ImmAssociateContext(hwndh, IntPtr.Zero)
+        SetForegroundWindow(Handle.ToInt32)
+        ImmAssociateContext(Browser.Handle, IntPtr.Zero)
 
         Browser.Document.forms(0).elements("ImageFile1").focus()
         ' SendKeys treats + ^ % ~ ( ) { } [ ] as commands, so each is wrapped in braces. For
@@ -551,13 +546,13 @@ Public Class AucBrowser
         WaitEvent(ToEvent.SubmitForm)
     End Sub
     'URLにブラウザを移動し、イベントが引き起こされるまで待つ。
-    Private Function NavigateUntilEvent(ByVal url As String, ByVal e As ToEvent) As Boolean
+    Private Sub NavigateUntilEvent(ByVal url As String, ByVal e As ToEvent)
         ' Clears any cancel code left from the last page, so only a page reached by this
         ' navigation can abort the wait.
         Cancel = CancelCode.NO_CANCEL
         Browser.Navigate2(url)
         WaitEvent(e)
-    End Function
+    End Sub
     '指定されたイベントが発生するまで待つ
     Private Sub WaitEvent(ByVal e As ToEvent)
         EV = CType(0, ToEvent)
@@ -583,7 +578,6 @@ Public Class AucBrowser
 
         Dim c As ItemData.ClosingTime = id.GetClosingTime
 
-        Dim time1 As Long = Now.Ticks
         NavigateUntilEvent(id.SubmitUrl + "&tos=yes", ToEvent.SubmitForm)
         RaiseEvent SubmitStepIn(Me, sse)
         UploadPictures(id)
@@ -633,7 +627,6 @@ Public Class AucBrowser
             .elements("numResubmit").selectedindex = id.numResubmit
 
         End With
-        Dim d As New TimeSpan(Now.Ticks - time1)
         PushAuctionButton(-1, ToEvent.Preview)
 
         ' Only reached once the preview click has raised Preview. If the form still has more than
@@ -659,8 +652,8 @@ Public Class AucBrowser
 
         Dim html As String = Browser.Document.body.innerhtml
         Dim start As Integer = html.IndexOf("page")
-        Dim lentgh As Integer = html.IndexOf("""", start)
-        Return "http://" + html.Substring(start, lentgh - start)
+        Dim finish As Integer = html.IndexOf("""", start)
+        Return "http://" + html.Substring(start, finish - start)
     End Function
     Private Sub SetPayments(ByVal id As ItemData)
         With Browser.Document.forms("auction")
@@ -849,8 +842,8 @@ Public Class AucBrowser
         Dim i As Integer = InnerString.IndexOf("終了日時：")
         Dim R As New Regex("(\d{1,2})月 (\d{1,2})日 (\d{1,2})時 (\d{1,2})分")
         ' Closing time is the first date after the "終了日時：" label, with the year from SiteTime.
-        Dim mDescent As Match = R.Match(InnerString, i)
-        id.ClosedTime = SiteTime(mDescent)
+        Dim mclosed As Match = R.Match(InnerString, i)
+        id.ClosedTime = SiteTime(mclosed)
         Return id
 
 

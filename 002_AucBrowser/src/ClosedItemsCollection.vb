@@ -49,7 +49,7 @@ Friend Class ClosedItemsCollection
         ' Reaching the previous first item puts the new batch in front of the old items, and
         ' False tells the caller to stop adding.
         If ID = TopID Then
-            list.InsertRange(0, CType(templist, ICollection))
+            list.InsertRange(0, templist)
             Return False
         End If
 

@@ -16,10 +16,9 @@ Public Class ItemData
         ' An unset Date equals Date's default value, so this catches a closing day that was
         ' never chosen.
         If ClosingDate = Nothing Then
-            Const msg2 As String = "終了日が選択されていません｡"
-            Dim ex2 As New AucCancelException(CancelCode.DATA_ERROR)
-            ex2.Msg = msg2
-            Throw ex2
+            Dim ex As New AucCancelException(CancelCode.DATA_ERROR)
+            ex.Msg = "終了日が選択されていません｡"
+            Throw ex
         End If
 
         Dim dt As System.DateTime = System.DateTime.Now
@@ -78,10 +77,9 @@ Public Class ItemData
             ' The "h" format shows midnight as 12, so it is rewritten to 0.
             Dim hours As String = (time.ToString("tth時")).Replace("午前12時", "午前0時")
 
-            Const msg3 As String = "終了可能日時は{0}（{1}日目）の{2}{3}"
-            Dim ex3 As New AucCancelException(CancelCode.DATA_ERROR)
-            ex3.Msg = String.Format(msg3, day, days, hours, word)
-            Throw ex3
+            Dim ex As New AucCancelException(CancelCode.DATA_ERROR)
+            ex.Msg = String.Format("終了可能日時は{0}（{1}日目）の{2}{3}", day, days, hours, word)
+            Throw ex
         End If
 
         Dim ct As New ClosingTime
@@ -129,9 +127,9 @@ Public Class ItemData
             End If
         End If
 
-        ' The condition comment is required, and limited to 30 bytes, only when Status equals
-        ' Closed_NoBid.
-        If Status = ItemStatus.Closed_NoBid Then
+        ' The condition comment is required, and limited to 30 bytes, only when Status is 2,
+        ' その他.
+        If Status = 2 Then
             If StatusComment = "" Then
                 msg += "・状態のコメントを入力してください｡"
             ElseIf IsUnder(StatusComment, 30) = False Then

@@ -29,10 +29,9 @@ Public Class Shipment
     ''' label. ShippingFee must not be Nothing here.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Dim t As Boolean = True
-        If IsNumeric(Me.ShippingFee) = t Then
+        If IsNumeric(Me.ShippingFee) = True Then
             Return String.Format(Me.ShipmentName & " ({0}円)", Me.ShippingFee)
-        ElseIf Me.ShippingFee.StartsWith("http") = t Then
+        ElseIf Me.ShippingFee.StartsWith("http") = True Then
             Return Me.ShipmentName & " (送料表)"
         Else
             Return Me.ShipmentName
