@@ -70,16 +70,15 @@ Public Class ChListBox
     End Sub
 
     Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
-        Const bCheckBox As Boolean = True
         ' The layout is a 13-pixel check column, a 2-pixel gap and then the text at X + 15. The
         ' check column is always filled with the window colour, so the selection highlight never
         ' covers it.
         Dim sRectangle As New Rectangle(e.Bounds.X + 15, e.Bounds.Y, e.Bounds.Width - 16, e.Bounds.Height)
         Using backBrush As New SolidBrush(e.BackColor)
-            e.Graphics.FillRectangle(backBrush, CType(sRectangle, Rectangle))
+            e.Graphics.FillRectangle(backBrush, sRectangle)
         End Using
         sRectangle = New Rectangle(e.Bounds.X, e.Bounds.Y, 13, e.Bounds.Height)
-        e.Graphics.FillRectangle(SystemBrushes.Window, CType(sRectangle, Rectangle))
+        e.Graphics.FillRectangle(SystemBrushes.Window, sRectangle)
 
         ' Index -1 is drawn when the list is empty. In that case only the background is painted.
         If e.Index > -1 And e.Index < Me.Items.Count Then
@@ -97,9 +96,9 @@ Public Class ChListBox
             If Me.HorizontalExtent < itmWidth Then Me.HorizontalExtent = itmWidth + 12
             'チェックボックス描画
             Dim NowItem As CheckedBoxItem = CType(Me.Items(e.Index), CheckedBoxItem)
-            If NowItem.CheckBox = bCheckBox Then
+            If NowItem.CheckBox = True Then
                 Dim clientRect As Rectangle = New Rectangle(e.Bounds.X, e.Bounds.Y, 13, e.Bounds.Height)
-                If NowItem.Checked = bCheckBox Then
+                If NowItem.Checked = True Then
                     ControlPaint.DrawCheckBox(e.Graphics, clientRect, ButtonState.Flat Or ButtonState.Checked)
                 Else
                     ControlPaint.DrawCheckBox(e.Graphics, clientRect, ButtonState.Flat)
@@ -130,16 +129,14 @@ Public Class ChListBox
         Dim CurIdx As Int32 = Me.SelectedIndex
         If CurIdx = -1 Then Exit Sub
         Dim CurCheckItem As CheckedBoxItem = CType(Me.Items(CurIdx), CheckedBoxItem)
-        Dim item As Object = Me.Items(CurIdx)
-        Dim b As Boolean = Not (CType(Me.Items(CurIdx), CheckedBoxItem).Checked)
-        If b Then                       'チェックを入れようとしている場合
+        If Not CurCheckItem.Checked Then 'チェックを入れようとしている場合
             If CheckCount = MAXCHECK Then
                 MsgBox("これ以上選択できません｡", MsgBoxStyle.Exclamation)
                 Exit Sub
             Else
                 CurCheckItem.Checked = True
                 Me.Items.RemoveAt(CurIdx)
-                Me.Items.Insert(CheckCount, item)
+                Me.Items.Insert(CheckCount, CurCheckItem)
                 ' This shows the newly checked row with up to four rows above it. For example,
                 ' CheckCount 6 gives TopIndex 2.
                 Dim T As Int32 = CheckCount - 4
@@ -150,22 +147,21 @@ Public Class ChListBox
         Else
             CurCheckItem.Checked = False
             Me.Items.RemoveAt(CurIdx)
-            Me.Items.Insert(CheckCount - 1, item)
+            Me.Items.Insert(CheckCount - 1, CurCheckItem)
             CheckCount = CheckCount - 1
         End If
     End Sub
 
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
         Dim CurIdx As Int32
-        Const bCheck As Boolean = True
         If e.KeyCode = Keys.Delete Then
             CurIdx = Me.SelectedIndex
             If CurIdx = -1 Then Exit Sub
             Dim CurCheckItem As CheckedBoxItem = CType(Me.Items(CurIdx), CheckedBoxItem)
-            Dim CurKind As [Shipment] = CType(CurCheckItem.Item, [Shipment])
+            Dim CurKind As Shipment = CType(CurCheckItem.Item, Shipment)
             If MsgBox(CurKind.ToString & "を削除しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation) = MsgBoxResult.Yes Then
                 ' Deleting a checked item shrinks the checked block.
-                If CurCheckItem.Checked = bCheck Then CheckCount = CheckCount - 1
+                If CurCheckItem.Checked = True Then CheckCount = CheckCount - 1
                 Me.Items.RemoveAt(CurIdx)
                 Me.HorizontalExtent = 0
                 If Me.Items.Count = 0 Then Me.lblInit.Visible = True
@@ -188,7 +184,7 @@ Public Class ChListBox
     Private Sub EditItem(ByVal sender As Object, ByVal e As EventArgs)
         Dim rf As New frmRegistShipment()
         Dim CurCheckItem As CheckedBoxItem = CType(Me.SelectedItem, CheckedBoxItem)
-        rf.Shipment = CType(CurCheckItem.Item, [Shipment])
+        rf.Shipment = CType(CurCheckItem.Item, Shipment)
         If rf.ShowDialog(Me) = DialogResult.OK Then
             CurCheckItem.Item = rf.Shipment
             Me.Invalidate()
@@ -196,11 +192,10 @@ Public Class ChListBox
         rf.Dispose()
     End Sub
     Private Sub DeleteItem(ByVal sender As Object, ByVal e As EventArgs)
-        Const bCheck As Boolean = True
         Dim CurCheckItem As CheckedBoxItem = CType(Me.SelectedItem, CheckedBoxItem)
-        Dim CurKind As [Shipment] = CType(CurCheckItem.Item, [Shipment])
+        Dim CurKind As Shipment = CType(CurCheckItem.Item, Shipment)
         If MsgBox(CurKind.ToString & "を削除しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation) = MsgBoxResult.Yes Then
-            If CurCheckItem.Checked = bCheck Then CheckCount = CheckCount - 1
+            If CurCheckItem.Checked = True Then CheckCount = CheckCount - 1
             Me.Items.Remove(CurCheckItem)
             If Me.Items.Count = 0 Then
                 Me.lblInit.Visible = True
@@ -224,45 +219,45 @@ Public Class ChListBox
     ''' </summary>
     Public Property AllItems() As CheckedBoxItem()
         Get
-            For Each SubitmA As Object In Me.Items
-                CType(SubitmA, CheckedBoxItem).Checked = False
-            Next SubitmA
+            For Each item As Object In Me.Items
+                CType(item, CheckedBoxItem).Checked = False
+            Next item
             Me.CheckCount = 0
-            Dim BabyItem((Me.Items.Count) - 1) As CheckedBoxItem
-            Me.Items.CopyTo(CType(BabyItem, Object()), 0)
-            Return BabyItem
+            Dim list((Me.Items.Count) - 1) As CheckedBoxItem
+            Me.Items.CopyTo(list, 0)
+            Return list
         End Get
 
-        Set(ByVal Babies() As CheckedBoxItem)
+        Set(ByVal Value() As CheckedBoxItem)
             ' An empty array only shows the prompt and leaves the current items in place.
             ' Resetting CheckCount to 0 assumes that the incoming items are unchecked.
-            If Babies.Length = 0 Then
+            If Value.Length = 0 Then
                 Me.lblInit.Visible = True
             Else
                 Me.Items.Clear()
                 Me.lblInit.Visible = False
                 Me.CheckCount = 0
-                Me.Items.AddRange(Babies)
+                Me.Items.AddRange(Value)
             End If
         End Set
     End Property
 
-    Public ReadOnly Property CheckedAllItems() As [Shipment]()
+    Public ReadOnly Property CheckedAllItems() As Shipment()
         Get
             ' Returns Nothing, not an empty array, when nothing is checked.
             If Me.CheckCount = 0 Then Return Nothing
-            Dim BabyItem((Me.CheckCount) - 1) As [Shipment]
+            Dim shipments((Me.CheckCount) - 1) As Shipment
             For i As Int32 = 0 To Me.CheckCount - 1
-                BabyItem(i) = CType(Me.Items(i).item, [Shipment])
+                shipments(i) = CType(Me.Items(i).item, Shipment)
             Next i
-            Return BabyItem
+            Return shipments
         End Get
     End Property
 
     Public Sub ClearAllCheck()
-        For Each SubitmA As Object In Me.Items
-            CType(SubitmA, CheckedBoxItem).Checked = False
-        Next SubitmA
+        For Each item As Object In Me.Items
+            CType(item, CheckedBoxItem).Checked = False
+        Next item
         Me.CheckCount = 0
         Me.NoCheck = False
         Me.Invalidate()
@@ -333,9 +328,9 @@ Public Class ChListBox
             Return s
         End Get
         Set(ByVal Keys() As String)
-            For Each SubitmA As Object In Me.Items
-                CType(SubitmA, CheckedBoxItem).Checked = False
-            Next SubitmA
+            For Each item As Object In Me.Items
+                CType(item, CheckedBoxItem).Checked = False
+            Next item
             Me.CheckCount = 0
             ' An empty key list sets NoCheck, so IsChecked will not ask.
             If Keys.Length = 0 Then
@@ -354,11 +349,11 @@ End Class
 <Serializable()> Public Class CheckedBoxItem
     Public Checked As Boolean
     Public CheckBox As Boolean
-    Public Item As [Shipment]
+    Public Item As Shipment
     Public CanRemove As Boolean
     Public Sub New(ByVal Data As Object, Optional ByVal Remove As Boolean = False, Optional ByVal Cb As Boolean = True)
         ' Data must be a Shipment or Nothing. ToString throws if Item is Nothing.
-        Me.Item = CType(Data, [Shipment])
+        Me.Item = CType(Data, Shipment)
         Me.Checked = False
         Me.CanRemove = Remove
         Me.CheckBox = Cb

@@ -14,7 +14,6 @@ Public Class CountTextBox : Inherits TextBox
     Public InitMesflag As Boolean = True
 
     Protected Overrides Sub OnTextChanged(ByVal e As System.EventArgs)
-        Dim enableflag As Boolean = True
         Dim cnt As Int32
         Dim oEnc As System.Text.Encoding
         oEnc = System.Text.Encoding.GetEncoding("euc-jp")
@@ -28,7 +27,7 @@ Public Class CountTextBox : Inherits TextBox
             RaiseEvent CharOverEvent(Me, New System.EventArgs)
         ElseIf cnt <= Max Then
             ' While disabled, the colour is left alone and no empty or under event is raised.
-            If Me.Enabled = enableflag Then
+            If Me.Enabled = True Then
                 Me.BackColor = SystemColors.Window
                 If Me.Text.Trim = "" Then
                     RaiseEvent CharZeroEvent(Me, New System.EventArgs)
@@ -61,9 +60,8 @@ Public Class CountTextBox : Inherits TextBox
         End Set
     End Property
     Protected Overrides Sub OnEnter(ByVal e As System.EventArgs)
-        Dim enableflag As Boolean = True
         ' The first entry clears the initial message and reveals the counter label.
-        If Me.InitMesflag = enableflag Then
+        If Me.InitMesflag = True Then
             InitMesflag = False
             Text = ""
             If lbl IsNot Nothing Then
@@ -74,9 +72,8 @@ Public Class CountTextBox : Inherits TextBox
     End Sub
     Public WriteOnly Property BackColorEnabled() As Boolean
         Set(ByVal Value As Boolean)
-            Dim enableflag As Boolean = True
             Me.Enabled = Value
-            If Value = enableflag Then
+            If Value = True Then
                 If pCount < 0 Then
                     Me.BackColor = Color.Yellow
                 Else
@@ -90,10 +87,9 @@ Public Class CountTextBox : Inherits TextBox
 
     Public Overrides Property Text() As String
         Get
-            Dim flg As Boolean = True
             ' Until the box is first entered, Text reads as empty whatever is displayed.
-            If Me.InitMesflag = flg Then Return ""
-            If Me.Narrow = flg Then
+            If Me.InitMesflag = True Then Return ""
+            If Me.Narrow = True Then
 
                 Dim sb As New System.Text.StringBuilder(MyBase.Text)
                 Dim i As Integer

@@ -168,7 +168,7 @@ Public Class LabelPictureBox
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
 
         ' Only a left press on a slot with an image starts a drag. Empty slots cannot be dragged.
-        If CInt(e.Button) = MouseButtons.Left And Not Me.Image Is Nothing Then
+        If e.Button = MouseButtons.Left And Not Me.Image Is Nothing Then
 
             Me.DoDragDrop(Me, DragDropEffects.Move)
 

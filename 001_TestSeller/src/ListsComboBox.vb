@@ -78,10 +78,10 @@ Public Class ListsComboBox
 
     Private Sub OnTbTextChanged(ByVal sender As Object, ByVal e As EventArgs)
 
-        Dim btecur As Encoding = Encoding.GetEncoding("euc-jp")
+        Dim euc As Encoding = Encoding.GetEncoding("euc-jp")
         ' The limit is 30 bytes in EUC-JP, not 30 characters. For example, five kanji take 10
         ' bytes, leaving 20.
-        Dim byteCharLeft As Integer = 30 - btecur.GetByteCount(Tb.Text)
+        Dim byteCharLeft As Integer = 30 - euc.GetByteCount(Tb.Text)
 
         If byteCharLeft < 0 Then
             Tb.BackColor = Color.Yellow

@@ -115,14 +115,11 @@ Public Class UpdownListBox
         If index < 0 Then '何もないところをクリックしたか調べる 
             Return
         End If
-        Dim o As Object = Me.Items(index)
-        Dim s As String = CStr(o)
         'ドラッグを開始する
-        Dim itemIndex As Integer = index
         ' The payload is the source index as an Integer; OnDragEnter refuses any drag that carries
         ' no Int32, or that another list started, since the index holds only in this list.
         Dragging = True
-        Me.DoDragDrop(itemIndex, Windows.Forms.DragDropEffects.Copy)
+        Me.DoDragDrop(index, Windows.Forms.DragDropEffects.Copy)
         Dragging = False
     End Sub
     Private Dragging As Boolean
