@@ -48,7 +48,7 @@ Public Class frmCategoryView
             ' A URL without "show" is a branch. It gets a placeholder child tagged "×" so the
             ' expand glyph appears. None of the URLs in IniCate contain "show", so every top-level
             ' node starts this way.
-            If CType(node.Tag, Object).indexof("show") = -1 Then
+            If CType(node.Tag, String).IndexOf("show") = -1 Then
                 n = New TreeNode
                 n.Tag = "×"
                 node.Nodes.Add(n)
@@ -165,12 +165,12 @@ Public Class frmCategoryView
     ''' The dialog must be shown with an owner, because Owner is read here. It opens at the owner's
     ''' position plus (85, 127) and cannot shrink below its designed size.
     ''' </summary>
-    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCategoryView_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '最小サイズを初期化時のフォームサイズに固定
         Me.MinimumSize = Me.Size
         'フォームの位置を決定
         Me.SetBounds(Me.Owner.Location.X + 85, Me.Owner.Location.Y + 127, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
-    End Sub 'Form3_Load
+    End Sub 'frmCategoryView_Load
 
     Private Sub TreeView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeView1.DoubleClick
         Dim nod As TreeNode = TreeView1.SelectedNode

@@ -66,8 +66,8 @@ Partial Public Class frmMain
             Return
         End If
         '出品設定データ読み込み
-        Dim seld As SettingsCoordinates
-        seld = SettingsDialog.SettingsData
+        Dim settingsdata As SettingsCoordinates
+        settingsdata = SettingsDialog.SettingsData
 
         '各コントロールからitemDataに値をコピー
         If SubmitCount = 1 Then
@@ -86,33 +86,32 @@ Partial Public Class frmMain
         End If
 
         Dim itemInfo As New ItemData
-        itemInfo.Bank = seld.Bank
-        itemInfo.Banks = seld.BankNames
-        itemInfo.YNetBanking = seld.YNetBanking
-        itemInfo.YPayment = seld.YKantanKessai
-        itemInfo.Cash = seld.Cash
-        itemInfo.Daibiki = seld.Daibiki
-        itemInfo.OtherPayments = seld.OtherPayments
-        itemInfo.Sakibarai = seld.Sakibarai
-        itemInfo.ReturnPolicy = seld.ReturnPolicy
-        itemInfo.ReturnPolicyComment = seld.ReturnComment
-        itemInfo.UketorigoKessai = seld.UketoriKessai
-        itemInfo.TokumeiOption = seld.TokumeiOption
-        itemInfo.Place = seld.Place
-        itemInfo.City = seld.City
-        itemInfo.International = seld.International
-        itemInfo.RatingLimit = seld.BidderLimit
-        itemInfo.AutoExtension = seld.AutoExtension
-        itemInfo.CloseEarly = seld.CloseEarly
-        itemInfo.numResubmit = seld.numResubmit '再出品数
-        itemInfo.BuyerChargeFee = seld.FeeChargedtoBuyer
+        itemInfo.Bank = settingsdata.Bank
+        itemInfo.Banks = settingsdata.BankNames
+        itemInfo.YNetBanking = settingsdata.YNetBanking
+        itemInfo.YPayment = settingsdata.YKantanKessai
+        itemInfo.Cash = settingsdata.Cash
+        itemInfo.Daibiki = settingsdata.Daibiki
+        itemInfo.OtherPayments = settingsdata.OtherPayments
+        itemInfo.Sakibarai = settingsdata.Sakibarai
+        itemInfo.ReturnPolicy = settingsdata.ReturnPolicy
+        itemInfo.ReturnPolicyComment = settingsdata.ReturnComment
+        itemInfo.UketorigoKessai = settingsdata.UketoriKessai
+        itemInfo.TokumeiOption = settingsdata.TokumeiOption
+        itemInfo.Place = settingsdata.Place
+        itemInfo.City = settingsdata.City
+        itemInfo.International = settingsdata.International
+        itemInfo.RatingLimit = settingsdata.BidderLimit
+        itemInfo.AutoExtension = settingsdata.AutoExtension
+        itemInfo.CloseEarly = settingsdata.CloseEarly
+        itemInfo.numResubmit = settingsdata.numResubmit '再出品数
+        itemInfo.BuyerChargeFee = settingsdata.FeeChargedtoBuyer
 
         '[20041212追加]
         itemInfo.ClosingDate = CDate(dcbClosingDate.SelectedValue)
         ' Index 0 is 出品時刻, so every entry is one above its hour. 午後3時～4時 is index 16 and gives
         ' hour 15, while 出品時刻 gives -1.
         itemInfo.ClosingHour = cmbClosingTime.SelectedIndex - 1
-        itemInfo.numResubmit = seld.numResubmit
 
 
         WebBrowser.Focus()
@@ -153,7 +152,7 @@ Partial Public Class frmMain
                     ' With saveas False, the listing is written with its auction URL into the
                     ' submitted folder and the waiting file is then deleted. A form that was never
                     ' saved or loaded has no ItemFiles and is not written.
-                    SaveItemData(seld.SubmittedFolder, False, False, strSubmitUrl)
+                    SaveItemData(settingsdata.SubmittedFolder, False, False, strSubmitUrl)
                 End If
                 i += 1
                 ' Stopping before loading keeps i inside ItemFiles.
@@ -175,20 +174,18 @@ Partial Public Class frmMain
 
             Return
         Catch ex As AucCancelException
-            Dim aucex As AucCancelException = CType(ex, AucCancelException)
-            If aucex.Cause = CancelCode.USER_CANCEL Then
+            If ex.Cause = CancelCode.USER_CANCEL Then
                 MsgBox("出品をキャンセルしました｡", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, "出品中止")
-            ElseIf aucex.Cause = CancelCode.DATA_ERROR Then
-                MsgBox(aucex.Msg, MsgBoxStyle.OKOnly + MsgBoxStyle.Exclamation)
-            ElseIf aucex.Cause = CancelCode.BROWSER_ERROR Then
+            ElseIf ex.Cause = CancelCode.DATA_ERROR Then
+                MsgBox(ex.Msg, MsgBoxStyle.OKOnly + MsgBoxStyle.Exclamation)
+            ElseIf ex.Cause = CancelCode.BROWSER_ERROR Then
                 MsgBox("出品エラーです｡ブラウザで確認してください｡", MsgBoxStyle.Critical, "出品中止")
             End If
             Return
         Catch exImage As AucImageException
-            Dim aucImageex As AucImageException = CType(exImage, AucImageException)
             MsgBox("出品画像ファイルを取得できません。", MsgBoxStyle.Critical, "出品中止")
             Return
-        Catch ExDirectoryNotFoundException As DirectoryNotFoundException
+        Catch exdir As DirectoryNotFoundException
             MsgBox("出品済みフォルダがありません！設定し直してください｡", MsgBoxStyle.Critical, "出品中止")
             Return
         Catch ex As Exception
@@ -378,11 +375,11 @@ Partial Public Class frmMain
         lcbStatusComment.ListIndex = cmbStatus.SelectedIndex
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearDescription.Click
+    Private Sub btnClearDescription_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearDescription.Click
         dcbDescription.ClearDescription()
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowBrowser.Click
+    Private Sub btnShowBrowser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowBrowser.Click
         If BrowserShow = True Then
             LastFormSize = Me.Size
             HideBrowser()
@@ -415,9 +412,8 @@ Partial Public Class frmMain
         RemoveMenu(hMenu, SC_MAXIMIZE, MF_BYCOMMAND)
     End Sub
     Private Sub RestoreSysMenu()
-        Dim hMenu As Integer
         ' A nonzero bRevert resets the system menu to its default, bringing Maximize back.
-        hMenu = GetSystemMenu(Me.Handle.ToInt32, 1)
+        GetSystemMenu(Me.Handle.ToInt32, 1)
     End Sub
 
 #Region "Browser関連プロパティ"

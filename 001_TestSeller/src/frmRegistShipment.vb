@@ -8,14 +8,13 @@ Public Class frmRegistShipment
     Private sp As AucBrowser.Shipment
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Const IsZen As Boolean = True
         If cmbShipmentName.Text = "" Then
             MsgBox("発送方法を入力してください｡", MsgBoxStyle.Exclamation)
             Exit Sub
         ElseIf (txtShippingFee.Text <> "") And (Not IsNumeric(txtShippingFee.Text)) And (Not txtShippingFee.Text.StartsWith("http")) Then
             MsgBox("送料または送料表URLを正しく入力してください｡", MsgBoxStyle.Exclamation)
             Exit Sub
-        ElseIf IsNumeric(txtShippingFee.Text) = IsZen Then
+        ElseIf IsNumeric(txtShippingFee.Text) = True Then
             Dim i As Integer = CInt(txtShippingFee.Text)
             If i < 0 Then
                 MsgBox("送料を正しく入力してください｡", MsgBoxStyle.Exclamation)
@@ -39,9 +38,9 @@ Public Class frmRegistShipment
     End Sub
 
     Private Sub cmbShipment_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbShipmentName.TextChanged
-        Dim sjisEnc As System.Text.Encoding = System.Text.Encoding.GetEncoding("euc-jp")
+        Dim eucEnc As System.Text.Encoding = System.Text.Encoding.GetEncoding("euc-jp")
         ' Example: 10 kanji take 20 bytes, so count is 10.
-        Dim count As Integer = Max - sjisEnc.GetByteCount(cmbShipmentName.Text)
+        Dim count As Integer = Max - eucEnc.GetByteCount(cmbShipmentName.Text)
         If count < 0 Then
             Me.cmbShipmentName.BackColor = System.Drawing.Color.Yellow
             Me.btnOK.Enabled = False

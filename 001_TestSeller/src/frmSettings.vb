@@ -36,7 +36,7 @@ Public Class frmSettings
 
     Public FontColor As Color
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSettings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Owner must be set, so show the dialog with an owner, or this line throws. It centres the
         ' dialog across the owner and puts its top a fifth of the way down. For example, an owner
         ' at X 100 and 800 wide, with a 416-wide dialog, gives X 292. The 0, 0 size is ignored
@@ -178,9 +178,6 @@ Public Class frmSettings
         End Get
     End Property
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' rc stays True; each check below compares against it.
-        Dim rc As Boolean = True
-
         ' At least one payment method is required. Other payments count as missing only when Items
         ' is Nothing.
         If chkBank.Checked = False And chkYKantanKessai.Checked = False And chkYNetBanking.Checked = False And chkDaibiki.Checked = False And chkCash.Checked = False Then
@@ -190,11 +187,11 @@ Public Class frmSettings
             End If
         End If
 
-        If ctbReturnPolicy.Over = rc Then
+        If ctbReturnPolicy.Over = True Then
             MsgBox("返品欄の備考が文字数オーバーです。", MsgBoxStyle.Exclamation)
             Exit Sub
         End If
-        If dcbCommonDescription.IsHTML() = rc Then
+        If dcbCommonDescription.IsHTML() = True Then
             MsgBox("共通の説明にタグは使えません｡", MsgBoxStyle.Exclamation)
             Exit Sub
         End If
