@@ -35,11 +35,10 @@ Public Class DurationComboBox : Inherits ComboBox
         RaiseEvent HourChangedEvent(Me, hc)
     End Sub
     Public Function GetClosingDuration() As String
-        Dim ct, st As DateTime
+        Dim st As DateTime
         Dim ss As Int32
         Dim strStart, strEnd As String
-        ct = New DateTime(Now.Year, Now.Month, Now.Day, Now.Hour, 0, 0)
-        st = ct
+        st = New DateTime(Now.Year, Now.Month, Now.Day, Now.Hour, 0, 0)
         ss = GetStartTime(st)
         strStart = st.AddHours(ss).ToString("M/dttth時")
         ' The window spans 144 hours, six days, after the earliest time.
@@ -49,12 +48,11 @@ Public Class DurationComboBox : Inherits ComboBox
     End Function
     Protected Overrides Sub OnDropDown(ByVal e As System.EventArgs)
         Dim ep, difday As Int32
-        Dim ct, st, et, edt As DateTime
+        Dim st, et, edt As DateTime
         Dim nw As DateTime
         Dim ss As Int32
         nw = Now
-        ct = New DateTime(nw.Year, nw.Month, nw.Day, nw.Hour, 0, 0)
-        st = ct
+        st = New DateTime(nw.Year, nw.Month, nw.Day, nw.Hour, 0, 0)
         ss = GetStartTime(st)
         st = st.AddHours(ss)
         ' Adds one entry per calendar day from st to st+143h. This gives 7 days, or 6 when st
