@@ -44,8 +44,8 @@ case "${1:-}" in
   start)
     display
     site
-    build 001_TestSeller/src/TestSeller.vbproj
-    (cd 001_TestSeller/src/bin/Debug/net48 && mono TestSeller.exe)
+    build TestSeller/src/TestSeller.vbproj
+    (cd TestSeller/src/bin/Debug/net48 && mono TestSeller.exe)
     ;;
   site)
     site
