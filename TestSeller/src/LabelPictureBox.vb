@@ -98,7 +98,7 @@ Public Class LabelPictureBox
         Set(ByVal Value As String)
             ' An empty string or Nothing clears the image, the path and the comment together.
             If (Value = "") Then
-                [Image] = Nothing
+                Me.Image = Nothing
                 pImagePath = Nothing
                 Me.Comment = ""
                 Return
@@ -116,7 +116,7 @@ Public Class LabelPictureBox
                 ' drawn or saved; the file stream itself is closed below.
                 Dim imagecopy As New IO.MemoryStream
                 imagefile.CopyTo(imagecopy)
-                [Image] = Image.FromStream(imagecopy)
+                Me.Image = Image.FromStream(imagecopy)
                 pImagePath = Value
                 ' Loading an image clears the comment, so any comment must be set after ImagePath.
                 Me.Comment = ""
